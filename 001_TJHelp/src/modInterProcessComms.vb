@@ -51,6 +51,34 @@ Friend Module modInterProcessComms
         Return False
     End Function
 
+    ''' <summary>
+    ''' Hands the key to an open help window of this title, in the layout WndProcHelpKeyHandler
+    ''' reads. False when no such window is open, or where user32 lacks FindWindow (Mono).
+    ''' </summary>
+    Public Function SendHelpKey(ByVal FormTitle As String, ByVal Key As String) As Boolean
+        Dim hWnd As IntPtr
+        Dim cds As CopyData
+        Dim buffer() As Byte
+
+        Try
+            hWnd = New IntPtr(FindWindow(Nothing, FormTitle))
+        Catch ex As EntryPointNotFoundException
+            Return False
+        End Try
+        If hWnd = IntPtr.Zero Then Return False
+
+        buffer = Encoding.Unicode.GetBytes(If(Key, String.Empty))
+        cds.KeyBytesLength = buffer.Length
+        cds.KeyPointer = Marshal.AllocHGlobal(buffer.Length)
+        Try
+            Marshal.Copy(buffer, 0, cds.KeyPointer, buffer.Length)
+            SendMessage(hWnd, WM_COPYDATA, IntPtr.Zero, cds)
+        Finally
+            Marshal.FreeHGlobal(cds.KeyPointer)
+        End Try
+        Return True
+    End Function
+
 #End Region
 
 #Region " API calls "
