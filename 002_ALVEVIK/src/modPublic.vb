@@ -33,6 +33,7 @@ Module modPublic
         LEDGER_TYPE_NOMINAL = 9
     End Enum
     Public gApp
+    Public User As clsNKUser
     ''' <summary>
     ''' Indexes 0 to 9.
     ''' </summary>
@@ -255,7 +256,7 @@ Module modPublic
         ' Starting at 3 skips a drive prefix such as "C:". Assigning Pos jumps the loop to the
         ' next backslash, and Next steps past it. "C:\a\b" gives "C:", "C:\a" and "C:\a\b".
         For Pos = 3 To PathLen
-            Pos = InStr(Pos, strPath, "\")
+            Pos = InStr(CInt(Pos), strPath, "\")
             If Pos = 0 Then Pos = Len(strPath) + 1
             mDirLevel = mDirLevel + 1
             ReDim Preserve mDirs(mDirLevel)

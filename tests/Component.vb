@@ -1,0 +1,24 @@
+Imports System.IO
+Imports ALVEVIK
+
+''' <summary>
+''' The component started as the host starts it, over a new stand-in database with the host's
+''' sample data.
+''' </summary>
+Friend Module Component
+
+    Friend Function Start() As FMAClient_Interface
+        Dim app As New FMAClient.FMACApplication With {.DBConnectString = FMAClient.MakeDatabase(Path.Combine(Path.GetTempPath, "ALVEVIKTests"))}
+        Dim fma As New FMAClient_Interface
+        fma.Initialise(app)
+        Return fma
+    End Function
+
+    ''' <summary>
+    ''' The rows of a query on the stand-in database.
+    ''' </summary>
+    Friend Function Rows(ByVal SQL As String) As DataRow()
+        Return GetView(SQL).Table.Rows.Cast(Of DataRow).ToArray
+    End Function
+
+End Module
