@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports ALVEVIK
 
 ''' <summary>
@@ -20,5 +21,12 @@ Friend Module Component
     Friend Function Rows(ByVal SQL As String) As DataRow()
         Return GetView(SQL).Table.Rows.Cast(Of DataRow).ToArray
     End Function
+
+    ''' <summary>
+    ''' Raises a control's event as the user's key or focus would, through its On... method.
+    ''' </summary>
+    Friend Sub Raise(ByVal ctl As Control, ByVal strMethod As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {e})
+    End Sub
 
 End Module

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.IO.Compression
-Imports System.Reflection
 Imports TJHelp
 Imports Xunit
 
@@ -25,10 +24,6 @@ Public Class TJHelpTests
     Private Shared Function StartArgs(ByVal ParamArray Extra() As String) As modMain.strucArgs
         Return modMain.ReadArgs({"/HelpFilesPath=" & SampleZip(), "/FormTitle=" & Title, "/DefaultSearchText="}.Concat(Extra).ToArray)
     End Function
-
-    Private Shared Sub Raise(ByVal ctl As Control, ByVal strMethod As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {e})
-    End Sub
 
     <Fact>
     Public Sub StartWithKeyShowsThatTopic()

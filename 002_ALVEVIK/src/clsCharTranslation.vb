@@ -25,13 +25,13 @@ Namespace Global.TJCharacterTranslation
 
         ''' <summary>
         ''' ToHost turns ANSI text into host bytes, otherwise host bytes into ANSI text. A character
-        ''' the other set lacks is left as it is.
+        ''' the other set lacks is left as it is; Nothing reads as an empty text.
         ''' </summary>
         Public Function CharTranslate(ByVal Text As String, ByVal ToHost As Boolean) As String
-            Dim sbResult As New System.Text.StringBuilder(Text.Length)
+            Dim sbResult As New System.Text.StringBuilder
             Dim intPos As Integer
 
-            For Each chr As Char In Text
+            For Each chr As Char In If(Text, "")
                 If AscW(chr) < 128 Then
                     sbResult.Append(chr)
                 ElseIf ToHost Then

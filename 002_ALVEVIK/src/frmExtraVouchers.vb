@@ -51,7 +51,7 @@ Public Class frmExtraVouchers
         fgVoucherGroups.SetCellCheck(0, 0, CheckEnum.Unchecked)
         With bsVoucherGroups
             .MoveFirst()
-            Do While .Position <> .Count - 1
+            For intGroup As Integer = 0 To .Count - 1
                 drTemp = .Current
                 sVoucherGrp = sVoucherGrp & "|" & drTemp.Row.Item("T71_VOUCHER_GROUP")
                 bChecked = False
@@ -69,7 +69,7 @@ Public Class frmExtraVouchers
                 fgVoucherGroups.AddItem(bChecked & vbTab & drTemp.Row.Item("T71_VOUCHER_GROUP") & vbTab & _
                                         drTemp.Row.Item("T71_VOUCHER_DESC"))
                 .MoveNext()
-            Loop
+            Next
         End With
         Cursor = Cursors.Default
     End Sub

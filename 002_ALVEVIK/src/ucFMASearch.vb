@@ -104,7 +104,7 @@ Partial Public Class ucFMASearch
 			Dim lngWidth As Integer
 			Dim sControlsPerRow As Short
 
-			If mSearchType = SearchTypes.SEARCH_TYPE_NONE Then
+			If mSearchType = SearchTypes.SEARCH_TYPE_ACCOUNT Then
 				mSubSearchType = value
 			Else
 				mSearchType = value

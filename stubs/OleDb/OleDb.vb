@@ -111,7 +111,7 @@ Namespace Global.System.Data.OleDb
         Private Shared Function OuterJoins(ByVal strSQL As String) As String
             If Not strSQL.Contains("(+)") Then Return strSQL
             Dim dicConditions As New Dictionary(Of String, List(Of String))
-            strSQL = Regex.Replace(strSQL, "\s+And\s+([\w.]+)\s*(\(\+\))?\s*=\s*([\w.']+)\s*(\(\+\))?", Function(m)
+            strSQL = Regex.Replace(strSQL, "\s+And\s+([\w.]+)\s*(\(\+\))?\s*=\s*([\w.']+)(\s*\(\+\))?", Function(m)
                                                                                                       If Not (m.Groups(2).Success OrElse m.Groups(4).Success) Then Return m.Value
                                                                                                       Dim strAlias As String = If(m.Groups(2).Success, m.Groups(1), m.Groups(3)).Value.Split("."c)(0)
                                                                                                       If Not dicConditions.ContainsKey(strAlias) Then dicConditions(strAlias) = New List(Of String)
