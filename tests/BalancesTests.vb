@@ -43,4 +43,46 @@ Public Class BalancesTests
                       "1.000002" & vbTab & "BALTIC MARINE AGENCY" & vbTab & "EUR" & vbTab & "300" & vbTab & "0" & vbTab & "300"}, Export(frm))
     End Sub
 
+    <Fact>
+    Public Sub ExportKeepsToBookDateAndVoucherGroupAndOneBound()
+        Dim frm As frmFlaggedUnflaggedBalances = OpenBalances()
+        frm.txtAccountTo.Text = "1000001"
+        frm.c1deBookDateFrom.Text = "01/03/26"
+        frm.c1deBookDateTo.Text = "30/06/26"
+        Assert.Equal({"1.000001" & vbTab & "ACME INSURANCE LTD" & vbTab & "EUR" & vbTab & "800" & vbTab & "0" & vbTab & "800"}, Export(frm).Skip(1))
+
+        frm.btnClear.PerformClick()
+        frm.txtAccountFrom.Text = "1000001"
+        frm.txtFromVG.Text = "PR"
+        frm.txtToVG.Text = "PR"
+        Assert.Equal({"1.000001" & vbTab & "ACME INSURANCE LTD" & vbTab & "GBP" & vbTab & "1500" & vbTab & "250.5" & vbTab & "1750.5"}, Export(frm).Skip(1))
+    End Sub
+
+    <Fact>
+    Public Sub RangeChecksAndNoRows()
+        Dim frm As frmFlaggedUnflaggedBalances = OpenBalances()
+        Using msgs As New MessageBoxes
+            frm.txtAccountFrom.Text = "100000"
+            Dim e As New System.ComponentModel.CancelEventArgs
+            Raise(frm.txtAccountFrom, "OnValidating", e)
+            Assert.True(e.Cancel)
+            frm.txtAccountFrom.Text = "1000002"
+            frm.txtAccountTo.Text = "1000001"
+            frm.btnExport.PerformClick()
+            frm.txtAccountTo.Text = ""
+            frm.c1deBookDateFrom.Text = "02/01/26"
+            frm.c1deBookDateTo.Text = "01/01/26"
+            frm.btnExport.PerformClick()
+            frm.c1deBookDateFrom.Value = "0"
+            frm.txtFromVG.Text = "RI"
+            frm.txtToVG.Text = "AB"
+            frm.btnExport.PerformClick()
+            frm.txtFromVG.Text = "ZZ"
+            frm.txtToVG.Text = ""
+            frm.btnExport.PerformClick()
+            Assert.Equal({"Account Number must 7 digits.", "Account: Invalid range", "Book Date: Invalid range", "Voucher Group: Invalid range", "There are no items for the specified criteria."}, msgs.Texts)
+        End Using
+        Assert.Empty(Directory.GetFiles(strFolder))
+    End Sub
+
 End Class

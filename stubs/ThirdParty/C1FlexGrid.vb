@@ -690,9 +690,9 @@ Namespace C1.Win.C1FlexGrid
             If TypeOf obj Is Boolean Then
                 ControlPaint.DrawCheckBox(g, rect.X + (rect.Width - CheckSize) \ 2, rect.Y + (rect.Height - CheckSize) \ 2, CheckSize, CheckSize, If(CBool(obj), ButtonState.Checked, ButtonState.Normal))
             Else
-                Dim fmt As TextFormatFlags = TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.SingleLine
+                Dim fmt As TextFormatFlags = TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix
                 If Cols(intCol).Style.TextAlign = TextAlignEnum.CenterCenter Then fmt = fmt Or TextFormatFlags.HorizontalCenter
-                TextRenderer.DrawText(g, CellText(obj), Font, Rectangle.Inflate(rect, -2, 0), If(blnSelected, SystemColors.HighlightText, ForeColor), fmt)
+                TextRenderer.DrawText(g, CellText(obj).Replace(vbCrLf, "  "), Font, Rectangle.Inflate(rect, -2, 0), If(blnSelected, SystemColors.HighlightText, ForeColor), fmt)
             End If
             If mblnButtonShown AndAlso intRow = mintRow AndAlso intCol = mintCol Then
                 ControlPaint.DrawButton(g, ButtonRect(rect), ButtonState.Normal)
