@@ -161,7 +161,8 @@ Public Class FMAClient_Interface
             Dim objAssembly As System.Reflection.Assembly
             objAssembly = System.Reflection.Assembly.GetAssembly(Me.GetType)
             Dim fi As New System.IO.FileInfo(objAssembly.Location)
-            gTJHelpExePath = fi.Directory.FullName & "\Resources\TJHelp.exe"
+            ' Combined, so that Mono, which finds a program's folder from its path, runs it from there.
+            gTJHelpExePath = IO.Path.Combine(fi.Directory.FullName, "Resources", "TJHelp.exe")
             gTJHelpFilesPath = fi.Directory.FullName & "\Resources\Help Files.zip"
             gTJHelpFormTitle = "Valdetia Insurance Group Statements"
         End If
