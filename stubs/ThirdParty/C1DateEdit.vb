@@ -10,21 +10,16 @@ Namespace C1.Win.C1Input
     <Flags>
     Public Enum FormatInfoInheritFlags
         None = 0
-        All = 255
     End Enum
 
     Public Enum FormatTypeEnum
         DefaultFormat
         CustomFormat
-        ShortDate
-        LongDate
     End Enum
 
     <Flags>
     Public Enum DropDownControlButtonFlags
         None = 0
-        UpDown = 1
-        DropDown = 2
     End Enum
 
     Public Class FormatInfo

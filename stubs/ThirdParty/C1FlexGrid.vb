@@ -23,63 +23,35 @@ Namespace C1.Win.C1FlexGrid
     Public Enum ClearFlags
         Content = 1
         Style = 2
-        UserData = 4
-        All = 7
     End Enum
 
     Public Enum TextAlignEnum
-        LeftTop
         LeftCenter
-        LeftBottom
-        CenterTop
         CenterCenter
-        CenterBottom
-        RightTop
-        RightCenter
-        RightBottom
-        GeneralTop
-        GeneralCenter
-        GeneralBottom
     End Enum
 
     Public Enum AllowDraggingEnum
         None
-        Columns
-        Rows
-        Both
     End Enum
 
     Public Enum AllowResizingEnum
         None
-        Columns
-        Rows
         Both
     End Enum
 
     Public Enum HighLightEnum
         Never
-        Always
         WithFocus
     End Enum
 
     Public Enum SelectionModeEnum
         [Default]
-        Cell
-        CellRange
         Row
         RowRange
-        Column
-        ColumnRange
-        ListBox
     End Enum
 
     Public Enum FocusRectEnum
         None
-        Light
-        Heavy
-        Solid
-        Raised
-        Inset
     End Enum
 
     Public Class RowColEventArgs
@@ -856,10 +828,7 @@ Namespace C1.Win.C1FlexGrid.Util.BaseControls
 
     Public Enum BorderStyleEnum
         None
-        FixedSingle
-        Fixed3D
         Light3D
-        XpThemes
     End Enum
 
 End Namespace

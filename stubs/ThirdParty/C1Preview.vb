@@ -8,8 +8,6 @@ Namespace C1.C1Preview
 
     Public Enum PageScalingEnum
         None
-        FitToPageWidth
-        FitToPage
     End Enum
 
 End Namespace
@@ -19,28 +17,20 @@ Namespace C1.Win.C1Preview
     <Flags>
     Public Enum C1PreviewActionFlags
         None = 0
-        All = Integer.MaxValue
     End Enum
 
     Public Enum PageLayoutEnum
         [Default]
-        SinglePage
-        TwoUp
         Continuous
     End Enum
 
     <Flags>
     Public Enum ShowRulersFlags
         None = 0
-        Horizontal = 1
-        Vertical = 2
     End Enum
 
     Public Enum ZoomModeEnum
-        Custom
-        ActualSize
         PageWidth
-        WholePage
     End Enum
 
     Public Class ExporterOptions

@@ -24,23 +24,14 @@ Imports System.Xml
 Namespace C1.C1Report
 
     Public Enum OrientationEnum
-        [Default]
         Portrait
         Landscape
     End Enum
 
     Public Enum SectionTypeEnum
-        Detail
-        Header
-        Footer
-        PageHeader
-        PageFooter
         GroupHeader1
-        GroupFooter1
         GroupHeader2
-        GroupFooter2
         GroupHeader3
-        GroupFooter3
     End Enum
 
     Public Class ReportEventArgs
