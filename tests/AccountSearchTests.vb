@@ -49,6 +49,13 @@ Public Class AccountSearchTests
         Assert.Equal("Account Name", ucSearch.fgData.Cols("ACCOUNT_NAME").Caption)
         Assert.Equal("ACME INSURANCE LTD" & vbCrLf & "1 High Street" & vbCrLf & "London" & vbCrLf & "EC1A 1AA", ucSearch.fgData(1, ucSearch.fgData.Cols("NAME_ADDRESS").Index))
 
+        ' The name and address cell's button drops the whole address down.
+        Dim rectCell As Rectangle = ucSearch.fgData.GetCellRect(1, ucSearch.fgData.Cols("NAME_ADDRESS").Index)
+        Raise(ucSearch.fgData, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, rectCell.X + 5, rectCell.Y + 5, 0))
+        Raise(ucSearch.fgData, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, rectCell.Right - 5, rectCell.Y + 5, 0))
+        Assert.True(ucSearch.txtAddressDrop.Visible)
+        Assert.Equal(4, ucSearch.txtAddressDrop.Lines.Length)
+
         ucSearch.fgData.Select(2, 1)
         Raise(ucSearch.fgData, "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Assert.Equal("1000002", frmBalances.txtAccountFrom.Text)
