@@ -28,7 +28,7 @@ Public Class FilterTests
         End Using
         Dim frmPreview As frmStatementPreview = Application.OpenForms.OfType(Of frmStatementPreview).Single
         Assert.False(frm.Visible)
-        Console.WriteLine(frmPreview.c1ppStatement.PreviewPane.Text)
+        Assert.Contains("STATEMENT   Account 1.000002", frmPreview.c1ppStatement.PreviewPane.Text)
         frmPreview.Close()
         Assert.True(frm.Visible)
     End Sub
