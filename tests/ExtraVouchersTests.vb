@@ -29,6 +29,16 @@ Public Class ExtraVouchersTests
         Raise(txt, "OnKeyUp", New KeyEventArgs(Key))
     End Sub
 
+    ''' <summary>
+    ''' Types a voucher into the extra vouchers grid's row, as the user does in its editor.
+    ''' </summary>
+    Private Shared Sub TypeVoucher(ByVal frm As frmExtraVouchers, ByVal Row As Integer, ByVal Text As String)
+        frm.fgExtraVouchers.Select(Row, 0)
+        Raise(frm.fgExtraVouchers, "OnKeyPress", New KeyPressEventArgs(Text(0)))
+        Type(frm.fgExtraVouchers.Controls.OfType(Of TextBox).Single, Text)
+        Raise(frm.fgExtraVouchers.Controls.OfType(Of TextBox).Single, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
+
     Private Shared Function Ticked(ByVal frm As frmExtraVouchers) As String()
         Return Enumerable.Range(1, frm.fgVoucherGroups.Rows.Count - 1).Where(Function(r) frm.fgVoucherGroups.GetCellCheck(r, 0) = CheckEnum.Checked).Select(Function(r) CStr(frm.fgVoucherGroups(r, 1))).ToArray
     End Function
@@ -57,12 +67,20 @@ Public Class ExtraVouchersTests
     <Fact>
     Public Sub CancelLeavesTheFilterAsItWas()
         gdsFilter.Tables("ExtraVoucherGrps").Rows.Add("AB")
+        gdsFilter.Tables("ExtraVouchers").Rows.Add("ZZ900001")
         Dim frm As frmExtraVouchers = OpenDialog()
         Assert.Equal({"AB"}, Ticked(frm))
         Type(frm.txtFromVG, "AB")
         Type(frm.txtToVG, "ZZ")
+        ' An OK refused for a wrong voucher keeps nothing of what it had begun to store.
+        TypeVoucher(frm, 2, "PR.12345")
+        Using msgs As New MessageBoxes
+            frm.btnOK.PerformClick()
+            Assert.Single(msgs.Texts)
+        End Using
         frm.btnCancel.PerformClick()
         Assert.Equal({"AB"}, gdsFilter.Tables("ExtraVoucherGrps").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Assert.Equal({"ZZ900001"}, gdsFilter.Tables("ExtraVouchers").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
         Assert.True(frmStatements.pnlMain.Enabled)
     End Sub
 
@@ -100,10 +118,7 @@ Public Class ExtraVouchersTests
         Assert.Equal("PR.000123", frm.fgExtraVouchers(1, 0))
 
         ' A voucher of the wrong length, typed into the grid, keeps the dialog open at its row.
-        frm.fgExtraVouchers.Select(2, 0)
-        Raise(frm.fgExtraVouchers, "OnKeyPress", New KeyPressEventArgs("P"c))
-        Type(frm.fgExtraVouchers.Controls.OfType(Of TextBox).Single, "PR.12345")
-        Raise(frm.fgExtraVouchers.Controls.OfType(Of TextBox).Single, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        TypeVoucher(frm, 2, "PR.12345")
         Assert.Equal(4, frm.fgExtraVouchers.Rows.Count)
         Using msgs As New MessageBoxes
             frm.btnOK.PerformClick()

@@ -52,6 +52,23 @@ Public Class FilterTests
     End Sub
 
     <Fact>
+    Public Sub ExportThatFailsGivesTheCultureBack()
+        Dim ciBefore As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim ciUser As New Globalization.CultureInfo("de-DE")
+        Threading.Thread.CurrentThread.CurrentCulture = ciUser
+        Dim ds As New DataSet
+        ds.Tables.Add("Statement").Columns.Add("ACCOUNT_NUMBER")
+        ds.Tables(0).Columns.Add("TEXT")
+        Try
+            ' One column type for two columns: the export fails part way.
+            Assert.ThrowsAny(Of Exception)(Sub() Call New clsExcel().GenerateExcelExport(ds, "Text"))
+            Assert.Same(ciUser, Threading.Thread.CurrentThread.CurrentCulture)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ciBefore
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExportCarriesHistoryColumnsOnlyFromS()
         Dim strFolder As String = Path.Combine(Path.GetTempPath, "ALVEVIKExcel")
         Directory.CreateDirectory(strFolder)

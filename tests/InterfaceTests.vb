@@ -52,7 +52,7 @@ Public Class InterfaceTests
         Try
             gApp.CurrentFMAUser.Company.Number = "002"
             Using msgs As New MessageBoxes
-                Assert.Equal("1", fma.Communicate(True, ""))
+                Assert.Equal("0", fma.Communicate(True, ""))
                 Assert.StartsWith("Valdetia Applications are not available in another Company", Assert.Single(msgs.Texts))
             End Using
             Assert.Empty(Application.OpenForms.OfType(Of frmFilter))

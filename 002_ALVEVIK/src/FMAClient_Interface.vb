@@ -193,6 +193,8 @@ ErrLabel:
         ' refused while this instance serves another company.
         If gApp.CurrentFMAUser.Company.Number <> mstrCompanyNumber Then
             MsgBox("Valdetia Applications are not available in another Company whilst it remains open in " & mstrCompanyNumber & " " & mstrCompanyName & "." & vbNewLine & vbNewLine & "Please close any open windows before switching to a new Company.", MsgBoxStyle.Exclamation)
+            ' Refused, so a required response tells the host it did not complete.
+            Return If(ResponseReqd, "0", Nothing)
         Else
 
             ' Errors are read from Err.Number below instead of being raised to the host.

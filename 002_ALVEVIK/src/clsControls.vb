@@ -46,7 +46,7 @@ Class clsControls
         Dim i As Control
         For Each i In mContainer.Controls
             If i.GetType.Name = mControl.GetType.Name And _
-                i.Name.StartsWith(mstrName) And _
+                i.Name.StartsWith(mstrName & "_") And _
                 i.Name.EndsWith("_" & Index) Then
                 FindControl = i
             End If

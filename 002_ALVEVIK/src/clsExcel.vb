@@ -36,185 +36,190 @@ Public Class clsExcel
         System.IO.File.WriteAllBytes(tmpfilename, My.Resources.ExcelTemplate.Export)
         Dim OldCI As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
 
-        ' Excel is driven under en-US. OldCI keeps the user's culture so its separators can still
-        ' build the number formats, and so it can be restored at the end.
+        ' Excel is driven under en-US. OldCI keeps the user's culture so it can be restored at the
+        ' end, also when the export fails.
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
-        Dim ExcelWorkBook As Object = ExcelApp.Workbooks.Add(Template:=tmpfilename)
+        Dim ExcelWorkBook As Object
         Dim ExcelWorkSheet As Object
-
-        System.IO.File.Delete(tmpfilename)
-        Dim Idx As Integer
-        Dim tmpS As String = ""
         Try
-            tmpS = ExcelWorkBook.Styles.item("Custom Date").NumberFormatLocal
-            ' Assumes the template's "Custom Date" format holds day, month and year at positions
-            ' 0, 3 and 6. They are reordered to the user's date order; ";@" keeps a text section.
-            Dim dd As String = tmpS.Substring(0, 2)
-            Dim mm As String = tmpS.Substring(3, 2)
-            Dim yy As String = tmpS.Substring(6, 2)
-            Dim ns As String = ""
-            If DF.StartsWith("M") Then
-                ns = mm + DateSep + dd + DateSep + yy
-            ElseIf DF.StartsWith("y") Then
-                ns = yy + DateSep + mm + DateSep + dd
-            Else
-                ns = dd + DateSep + mm + DateSep + yy
-            End If
-            ExcelWorkBook.Styles.item("Custom Date").NumberFormatLocal = ns & ";@"
-        Catch ex As Exception
-            ' If the rebuild failed after the old format was read, the template's format is put
-            ' back.
-            If tmpS.Length > 0 Then
-                ExcelWorkBook.Styles.item("Custom Date").NumberFormatLocal = tmpS
-            End If
-        End Try
-        ' One sheet must remain. It is renamed "Temp" so table sheets can be added after it, and
-        ' it is deleted once they exist.
-        While ExcelWorkBook.Sheets.Count <> 1
-            ExcelWorkBook.Sheets(ExcelWorkBook.Sheets.count).Delete
-        End While
-        ExcelWorkBook.Sheets.Item(1).Name = "Temp"
-        ' Stops Excel asking for confirmation when "Temp" is deleted.
-        ExcelApp.DisplayAlerts = False
-        For Idx = 1 To ExcelWorkBook.Styles.Count
-            If ExcelWorkBook.Styles.item(Idx).Name = "Custom Text" Then Exit For
-        Next
-        ' Idx ends at Count + 1 only when the loop found no style of that name.
-        If Idx > ExcelWorkBook.Styles.Count Then
-            With ExcelWorkBook.Styles.Add("Custom Text")
-                .Font.Bold = False
-                Try
-                    .NumberFormat = "@"
-                Catch ex As Exception
-                    MsgBoxTJ("Setting Number Format for Custom Text Failed." & vbCrLf & "Number Format:-@", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", 0, "")
-                End Try
-                .HorizontalAlignment = xlHAlignLeft
-            End With
-        End If
-        For Idx = 1 To ExcelWorkBook.Styles.Count
-            If ExcelWorkBook.Styles.item(Idx).Name = "Custom TextBold" Then Exit For
-        Next
-        If Idx > ExcelWorkBook.Styles.Count Then
-            With ExcelWorkBook.Styles.Add("Custom TextBold")
-                .Font.Bold = True
-                Try
-                    .NumberFormat = "@"
-                Catch ex As Exception
-                    MsgBoxTJ("Setting Number Format for Custom TexBold Failed." & vbCrLf & "Number Format:-@", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", 0, "")
-                End Try
-                .HorizontalAlignment = xlHAlignLeft
-            End With
-        End If
-        Dim MaxProgress As Integer = 0
-        For Each tbl As DataTable In ds.Tables
-            MaxProgress += tbl.Rows.Count
-        Next
-        RaiseEvent InitiateExportProgress(MaxProgress)
-        For Each tbl As DataTable In ds.Tables
-            ' Adds one sheet after the last, so sheets follow the table order.
-            ExcelWorkSheet = ExcelWorkBook.Sheets.Add(, ExcelWorkBook.Sheets.Item(ExcelWorkBook.Sheets.count), 1)
-            ExcelWorkSheet.name = tbl.TableName
+            ExcelWorkBook = ExcelApp.Workbooks.Add(Template:=tmpfilename)
 
-            Dim ExcelRC As Object
-
-            ExcelRC = ExcelWorkSheet.Columns("A:" & ColIndexNoToExcelCol(tbl.Columns.Count - 1))
-            ExcelRC.ClearFormats
-            Dim RowIdx As Integer = 1
-            ' When ColDataTypes is given, it needs a comma-separated entry for every column. An
-            ' empty entry falls back to the column's .NET type name.
-            Dim ColDTypes() As String = Split(ColDataTypes, ",")
-            For ColIdx As Integer = 0 To tbl.Columns.Count - 1
-                Dim cl1 As String = ColIndexNoToExcelCol(ColIdx)
-                Dim ColDType As String = ""
-                ExcelRC = ExcelWorkSheet.Columns(cl1 & ":" & cl1)
-                If ColDataTypes.Length > 0 Then
-                    If ColDTypes(ColIdx).Length > 0 Then ColDType = ColDTypes(ColIdx)
+            System.IO.File.Delete(tmpfilename)
+            Dim Idx As Integer
+            Dim tmpS As String = ""
+            Try
+                tmpS = ExcelWorkBook.Styles.item("Custom Date").NumberFormatLocal
+                ' Assumes the template's "Custom Date" format holds day, month and year at positions
+                ' 0, 3 and 6. They are reordered to the user's date order; ";@" keeps a text section.
+                Dim dd As String = tmpS.Substring(0, 2)
+                Dim mm As String = tmpS.Substring(3, 2)
+                Dim yy As String = tmpS.Substring(6, 2)
+                Dim ns As String = ""
+                If DF.StartsWith("M") Then
+                    ns = mm + DateSep + dd + DateSep + yy
+                ElseIf DF.StartsWith("y") Then
+                    ns = yy + DateSep + mm + DateSep + dd
+                Else
+                    ns = dd + DateSep + mm + DateSep + yy
                 End If
-                If ColDType.Length = 0 Then
-                    Select Case tbl.Columns(ColIdx).DataType.Name
-                        Case "Int", "Int64", "Int32"
-                            ColDType = "Quantity"
-                        Case "Decimal", "Double"
-                            ColDType = "Decimal"
-                        Case "DateTime"
-                            ColDType = "Date"
-                        Case Else
-                            ColDType = "Text"
-                    End Select
+                ExcelWorkBook.Styles.item("Custom Date").NumberFormatLocal = ns & ";@"
+            Catch ex As Exception
+                ' If the rebuild failed after the old format was read, the template's format is put
+                ' back.
+                If tmpS.Length > 0 Then
+                    ExcelWorkBook.Styles.item("Custom Date").NumberFormatLocal = tmpS
                 End If
-                For Idx = 1 To ExcelWorkBook.Styles.Count
-                    If ExcelWorkBook.Styles.item(Idx).Name = "Custom " & ColDType Then Exit For
-                Next
-                If Idx > ExcelWorkBook.Styles.Count Then
-                    With ExcelWorkBook.Styles.Add("Custom " & ColDType)
-                        Select Case ColDType
-                            Case "Date"
-                                .Font.Bold = False
-                                .HorizontalAlignment = xlHAlignCenter
-                            Case "Decimal"
-                                .Font.Bold = False
-                                Try
-                                    ' Builds the format from the user's separators. Example: group
-                                    ' "." and decimal "," give "_(#.##0,00_);(#.##0,00)", with
-                                    ' negatives in parentheses.
-                                    .NumberFormat = "_(#" & OldCI.NumberFormat.CurrencyGroupSeparator & "##0" & OldCI.NumberFormat.CurrencyDecimalSeparator & "00_);(#" & OldCI.NumberFormat.CurrencyGroupSeparator & "##0" & OldCI.NumberFormat.CurrencyDecimalSeparator & "00)"
-                                Catch ex As Exception
-                                    MsgBoxTJ("Setting Number Format for Custom " & ColDType & " Failed." & vbCrLf & "Number Format:-_(#,0.00_);(#,0.00)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", 0, "")
-                                End Try
-                                .HorizontalAlignment = xlHAlignRight
-                            Case "Quantity"
-                                .Font.Bold = False
-                                Try
-                                    .NumberFormat = "_(#" & OldCI.NumberFormat.CurrencyGroupSeparator & "##0_);(#" & OldCI.NumberFormat.CurrencyGroupSeparator & "##0)"
-                                Catch ex As Exception
-                                    MsgBoxTJ("Setting Number Format for Custom " & ColDType & " Failed." & vbCrLf & "Number Format:-_(#,0_);(#,0)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", 0, "")
-                                End Try
-                                .HorizontalAlignment = xlHAlignRight
-                        End Select
-                    End With
-                End If
-                ExcelRC.Style = "Custom " & ColDType
-                ExcelRC = ExcelWorkSheet.Range(cl1 & RowIdx & ":" & cl1 & RowIdx)
-                ExcelRC.style = "Custom TextBold"
-                ExcelRC.Value = tbl.Columns(ColIdx).ColumnName
+            End Try
+            ' One sheet must remain. It is renamed "Temp" so table sheets can be added after it, and
+            ' it is deleted once they exist.
+            While ExcelWorkBook.Sheets.Count <> 1
+                ExcelWorkBook.Sheets(ExcelWorkBook.Sheets.count).Delete
+            End While
+            ExcelWorkBook.Sheets.Item(1).Name = "Temp"
+            ' Stops Excel asking for confirmation when "Temp" is deleted.
+            ExcelApp.DisplayAlerts = False
+            For Idx = 1 To ExcelWorkBook.Styles.Count
+                If ExcelWorkBook.Styles.item(Idx).Name = "Custom Text" Then Exit For
             Next
-            RowIdx += 1
-            Dim sw As New Stopwatch
-            sw.Start()
-            ' Rows come from the view, so its sort and filter apply. MaxProgress counted every
-            ' row, so a filter raises fewer increments than announced.
-            For Each Rw As DataRowView In tbl.DefaultView
-                Dim DR(0 To tbl.Columns.Count - 1) As Object
+            ' Idx ends at Count + 1 only when the loop found no style of that name.
+            If Idx > ExcelWorkBook.Styles.Count Then
+                With ExcelWorkBook.Styles.Add("Custom Text")
+                    .Font.Bold = False
+                    Try
+                        .NumberFormat = "@"
+                    Catch ex As Exception
+                        MsgBoxTJ("Setting Number Format for Custom Text Failed." & vbCrLf & "Number Format:-@", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", 0, "")
+                    End Try
+                    .HorizontalAlignment = xlHAlignLeft
+                End With
+            End If
+            For Idx = 1 To ExcelWorkBook.Styles.Count
+                If ExcelWorkBook.Styles.item(Idx).Name = "Custom TextBold" Then Exit For
+            Next
+            If Idx > ExcelWorkBook.Styles.Count Then
+                With ExcelWorkBook.Styles.Add("Custom TextBold")
+                    .Font.Bold = True
+                    Try
+                        .NumberFormat = "@"
+                    Catch ex As Exception
+                        MsgBoxTJ("Setting Number Format for Custom TexBold Failed." & vbCrLf & "Number Format:-@", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", 0, "")
+                    End Try
+                    .HorizontalAlignment = xlHAlignLeft
+                End With
+            End If
+            Dim MaxProgress As Integer = 0
+            For Each tbl As DataTable In ds.Tables
+                MaxProgress += tbl.Rows.Count
+            Next
+            RaiseEvent InitiateExportProgress(MaxProgress)
+            For Each tbl As DataTable In ds.Tables
+                ' Adds one sheet after the last, so sheets follow the table order.
+                ExcelWorkSheet = ExcelWorkBook.Sheets.Add(, ExcelWorkBook.Sheets.Item(ExcelWorkBook.Sheets.count), 1)
+                ExcelWorkSheet.name = tbl.TableName
+
+                Dim ExcelRC As Object
+
+                ExcelRC = ExcelWorkSheet.Columns("A:" & ColIndexNoToExcelCol(tbl.Columns.Count - 1))
+                ExcelRC.ClearFormats
+                Dim RowIdx As Integer = 1
+                ' When ColDataTypes is given, it needs a comma-separated entry for every column. An
+                ' empty entry falls back to the column's .NET type name.
+                Dim ColDTypes() As String = Split(ColDataTypes, ",")
                 For ColIdx As Integer = 0 To tbl.Columns.Count - 1
-                    DR(ColIdx) = Rw.Item(ColIdx)
+                    Dim cl1 As String = ColIndexNoToExcelCol(ColIdx)
+                    Dim ColDType As String = ""
+                    ExcelRC = ExcelWorkSheet.Columns(cl1 & ":" & cl1)
+                    If ColDataTypes.Length > 0 Then
+                        If ColDTypes(ColIdx).Length > 0 Then ColDType = ColDTypes(ColIdx)
+                    End If
+                    If ColDType.Length = 0 Then
+                        Select Case tbl.Columns(ColIdx).DataType.Name
+                            Case "Int", "Int64", "Int32"
+                                ColDType = "Quantity"
+                            Case "Decimal", "Double"
+                                ColDType = "Decimal"
+                            Case "DateTime"
+                                ColDType = "Date"
+                            Case Else
+                                ColDType = "Text"
+                        End Select
+                    End If
+                    For Idx = 1 To ExcelWorkBook.Styles.Count
+                        If ExcelWorkBook.Styles.item(Idx).Name = "Custom " & ColDType Then Exit For
+                    Next
+                    If Idx > ExcelWorkBook.Styles.Count Then
+                        With ExcelWorkBook.Styles.Add("Custom " & ColDType)
+                            Select Case ColDType
+                                Case "Date"
+                                    .Font.Bold = False
+                                    .HorizontalAlignment = xlHAlignCenter
+                                Case "Decimal"
+                                    .Font.Bold = False
+                                    Try
+                                        ' NumberFormat always takes en-US separators; Excel shows them
+                                        ' in the user's own. Negatives are in parentheses.
+                                        .NumberFormat = "_(#,##0.00_);(#,##0.00)"
+                                    Catch ex As Exception
+                                        MsgBoxTJ("Setting Number Format for Custom " & ColDType & " Failed." & vbCrLf & "Number Format:-_(#,0.00_);(#,0.00)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", 0, "")
+                                    End Try
+                                    .HorizontalAlignment = xlHAlignRight
+                                Case "Quantity"
+                                    .Font.Bold = False
+                                    Try
+                                        .NumberFormat = "_(#,##0_);(#,##0)"
+                                    Catch ex As Exception
+                                        MsgBoxTJ("Setting Number Format for Custom " & ColDType & " Failed." & vbCrLf & "Number Format:-_(#,0_);(#,0)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, "", 0, "")
+                                    End Try
+                                    .HorizontalAlignment = xlHAlignRight
+                            End Select
+                        End With
+                    End If
+                    ExcelRC.Style = "Custom " & ColDType
+                    ExcelRC = ExcelWorkSheet.Range(cl1 & RowIdx & ":" & cl1 & RowIdx)
+                    ExcelRC.style = "Custom TextBold"
+                    ExcelRC.Value = tbl.Columns(ColIdx).ColumnName
                 Next
-                ExcelRC = ExcelWorkSheet.Range(ColIndexNoToExcelCol(0) & RowIdx & ":" & ColIndexNoToExcelCol(tbl.Columns.Count - 1) & RowIdx)
-                ' Writes a whole row in one COM call. As formulas, strings beginning with "=" are
-                ' entered as formulas.
-                ExcelRC.FormulaR1C1Local = DR
-
                 RowIdx += 1
-                RaiseEvent IncrementProgress()
-            Next
-            ExcelRC = ExcelWorkSheet.Columns("A:" & ColIndexNoToExcelCol(tbl.Columns.Count - 1))
-            ExcelRC.Columns.AutoFit()
-            ExcelWorkSheet.Range("A" & RowIdx & ":A" & RowIdx).Select
+                Dim sw As New Stopwatch
+                sw.Start()
+                ' Rows come from the view, so its sort and filter apply. MaxProgress counted every
+                ' row, so a filter raises fewer increments than announced.
+                For Each Rw As DataRowView In tbl.DefaultView
+                    Dim DR(0 To tbl.Columns.Count - 1) As Object
+                    For ColIdx As Integer = 0 To tbl.Columns.Count - 1
+                        DR(ColIdx) = Rw.Item(ColIdx)
+                    Next
+                    ExcelRC = ExcelWorkSheet.Range(ColIndexNoToExcelCol(0) & RowIdx & ":" & ColIndexNoToExcelCol(tbl.Columns.Count - 1) & RowIdx)
+                    ' Writes a whole row in one COM call. As formulas, strings beginning with "=" are
+                    ' entered as formulas.
+                    ExcelRC.FormulaR1C1Local = DR
 
-            ' The sheet and the application are passed ByRef so handlers can format the sheet
-            ' before the next table.
-            RaiseEvent SpreadSheetComplete(ExcelWorkSheet, ExcelApp)
-        Next
-        ExcelWorkBook.Sheets.Item("Temp").Delete
-        ExcelWorkBook.Sheets.Item(1).Select
-        ExcelApp.DisplayAlerts = True
-        ' Excel stays open under user control after the references below are released.
-        ExcelApp.Visible = True
-        ExcelApp.UserControl = True
-        System.Threading.Thread.CurrentThread.CurrentCulture = OldCI
-        releaseObject(ExcelWorkSheet)
-        releaseObject(ExcelWorkBook)
-        releaseObject(ExcelApp)
+                    RowIdx += 1
+                    RaiseEvent IncrementProgress()
+                Next
+                ExcelRC = ExcelWorkSheet.Columns("A:" & ColIndexNoToExcelCol(tbl.Columns.Count - 1))
+                ExcelRC.Columns.AutoFit()
+                ExcelWorkSheet.Range("A" & RowIdx & ":A" & RowIdx).Select
+
+                ' The sheet and the application are passed ByRef so handlers can format the sheet
+                ' before the next table.
+                RaiseEvent SpreadSheetComplete(ExcelWorkSheet, ExcelApp)
+            Next
+            ExcelWorkBook.Sheets.Item("Temp").Delete
+            ExcelWorkBook.Sheets.Item(1).Select
+            ExcelApp.DisplayAlerts = True
+            ' Excel stays open under user control after the references below are released.
+            ExcelApp.Visible = True
+            ExcelApp.UserControl = True
+        Finally
+            ' A failed export leaves Excel hidden and not under user control, so it closes once
+            ' released.
+            System.Threading.Thread.CurrentThread.CurrentCulture = OldCI
+            releaseObject(ExcelWorkSheet)
+            releaseObject(ExcelWorkBook)
+            releaseObject(ExcelApp)
+        End Try
         RaiseEvent FinishExportProgress()
     End Sub
 
@@ -247,7 +252,7 @@ Public Class clsExcel
         On Error Resume Next
         GetNewExcelObject = Nothing
         ' May start and quit a probe Excel instance to learn the version.
-        Dim v As Integer = Me.ExcelVersion(False)
+        Dim v As Integer = Me.ExcelVersion(True)
         If v > 0 Then GetNewExcelObject = CreateObject("Excel.Application." & v)
         If GetNewExcelObject Is Nothing Or Err.Number Then
             Err.Clear()
@@ -264,7 +269,8 @@ Public Class clsExcel
                     End If
                 Next
             Else
-                mintExcelAvailable = Int(GetNewExcelObject.Version)
+                ' Val reads "16.0" alike in every culture.
+                mintExcelAvailable = Int(Val(GetNewExcelObject.Version))
             End If
         End If
     End Function

@@ -148,7 +148,7 @@ Public Class clsStatementDocument
                     "ELSE    SUBSTRING(NAME_ADDRESS,1,CHARINDEX(':', NAME_ADDRESS)-1) " & _
                     "END ) AS ADDRESS_LINE_1, " & _
                     "  (CASE WHEN  	CHARINDEX(':', NAME_ADDRESS) = 0 THEN    '' ELSE  " & _
-                    "   CASE WHEN         CHARINDEX(':', NAME_ADDRESS, CHARINDEX(NAME_ADDRESS,':') + 1) = 0     " & _
+                    "   CASE WHEN         CHARINDEX(':', NAME_ADDRESS, CHARINDEX(':',NAME_ADDRESS) + 1) = 0     " & _
                     "THEN			 		SUBSTRING(NAME_ADDRESS,CHARINDEX(':',NAME_ADDRESS)+1, LEN(NAME_ADDRESS) - 1)    " & _
                     " ELSE " & _
                     "		SUBSTRING(NAME_ADDRESS,CHARINDEX(':',NAME_ADDRESS)+1, " & _
@@ -355,7 +355,7 @@ Public Class clsStatementDocument
                     "From FMAVIEW.T55_VIEW_ALL_CO Where T55_CO = '" & SqlText(User.Company) & "'"
             dvCurrency = GetView(strSQL)
             dvCurrency.RowFilter = "CURRENCY_CODE = '" & SqlText(e.Text) & "'"
-            If Not dvCurrency(0).Row.Item("CURRENCY_SYMBOL") Is Nothing Then
+            If dvCurrency.Count > 0 AndAlso Not IsDBNull(dvCurrency(0).Row.Item("CURRENCY_SYMBOL")) Then
                 e.Text = dvCurrency(0).Row.Item("CURRENCY_SYMBOL")
             End If
         ElseIf e.Section = SectionTypeEnum.GroupHeader2 Then

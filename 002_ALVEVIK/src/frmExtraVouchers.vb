@@ -108,6 +108,8 @@ Public Class frmExtraVouchers
     Private Function UpdateFilterDataSet() As Boolean
         Dim Voucher(0) As String
         Dim iRow As Integer
+        ' Kept so that a rejected voucher puts the filter back as it was, and Cancel then leaves it.
+        Dim dsSaved As DataSet = gdsFilter.Copy
 
         With fgVoucherGroups
             ' The table is cleared first so it holds only the groups ticked now.
@@ -128,7 +130,11 @@ Public Class frmExtraVouchers
                 If Not Voucher(0) Is Nothing Then
                     ' An early exit leaves the function's default False, so btnOK_Click keeps the
                     ' dialog open.
-                    If Not ValidVoucherNumber(Voucher, iRow) Then Exit Function
+                    If Not ValidVoucherNumber(Voucher, iRow) Then
+                        gdsFilter.Clear()
+                        gdsFilter.Merge(dsSaved)
+                        Exit Function
+                    End If
                     ' The dot is stripped so the table gets the 8-character form that
                     ' LoadExraVouchers splits again, e.g. "AB.123456" becomes "AB123456".
                     gdsFilter.Tables("ExtraVouchers").Rows.Add(Replace(Voucher(0), ".", ""))

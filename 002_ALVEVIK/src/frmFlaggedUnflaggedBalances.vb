@@ -62,9 +62,12 @@ Public Class frmFlaggedUnflaggedBalances
             Return
         End If
 
-        GenerateExportNew()
-        Me.Cursor = Cursors.Default
-        btnExport.Enabled = True
+        Try
+            GenerateExportNew()
+        Finally
+            Me.Cursor = Cursors.Default
+            btnExport.Enabled = True
+        End Try
         Return
     End Sub
 
@@ -126,89 +129,89 @@ Public Class frmFlaggedUnflaggedBalances
         Dim cultureOnEntry As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         'Set the Culture to US English
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            objBook = objApp.Workbooks.Add
+            objSheet = objBook.Sheets.Item(1)
+            ' Excel stays hidden while it is being filled. At the end it is shown and UserControl is
+            ' set, so it stays open for the user after the references are released.
+            objApp.Visible = False
 
-        objBook = objApp.Workbooks.Add
-        objSheet = objBook.Sheets.Item(1)
-        ' Excel stays hidden while it is being filled. At the end it is shown and UserControl is
-        ' set, so it stays open for the user after the references are released.
-        objApp.Visible = False
+            Dim ws As Object = objSheet
 
-        Dim ws As Object = objSheet
+            'Title
+            objRange = ws.Columns("A:F")
+            objRange.ClearFormats()
 
-        'Title
-        objRange = ws.Columns("A:F")
-        objRange.ClearFormats()
+            Dim intRow As Integer = 1
 
-        Dim intRow As Integer = 1
-
-        For intCol As Integer = 0 To 5
-            ' Maps columns 0..5 to letters "A".."F". This only works up to column Z.
-            objRange = ws.Range(Chr(intCol + 1 + 64) & intRow & ":" & Chr(intCol + 1 + 64) & intRow)
-            objRange.Font.Bold = True
-
-            Select Case intCol
-                Case 0
-                    objRange.Value = "Account"
-                    objRange.HorizontalAlignment = xlHAlignLeft
-                Case 1
-                    objRange.Value = "Account Name"
-                    objRange.HorizontalAlignment = xlHAlignLeft
-                Case 2
-                    objRange.Value = "Currency"
-                    objRange.HorizontalAlignment = xlHAlignLeft
-                Case 3
-                    objRange.Value = "Flagged"
-                    objRange.HorizontalAlignment = xlHAlignRight
-                Case 4
-                    objRange.Value = "Unflagged"
-                    objRange.HorizontalAlignment = xlHAlignRight
-                Case 5
-                    objRange.Value = "Total"
-                    objRange.HorizontalAlignment = xlHAlignRight
-            End Select
-        Next
-
-        intRow += 1
-
-        For Each rsRow As DataRowView In rsExcel
             For intCol As Integer = 0 To 5
+                ' Maps columns 0..5 to letters "A".."F". This only works up to column Z.
                 objRange = ws.Range(Chr(intCol + 1 + 64) & intRow & ":" & Chr(intCol + 1 + 64) & intRow)
-                If intCol = 0 Then
-                    ' The leading apostrophe makes Excel keep the cell as text. A dot is placed
-                    ' after the first digit, so "1234567" becomes "1.234567".
-                    objRange.Value = "'" & rsRow(0).ToString.Substring(0, 1) & "." & rsRow(0).ToString.Substring(1)
-                    objRange.HorizontalAlignment = xlHAlignLeft
-                Else
-                    ' Relies on the SELECT column order matching the headers: name, currency,
-                    ' flagged, unflagged, total.
-                    objRange.Value = rsRow(intCol)
-                End If
+                objRange.Font.Bold = True
+
+                Select Case intCol
+                    Case 0
+                        objRange.Value = "Account"
+                        objRange.HorizontalAlignment = xlHAlignLeft
+                    Case 1
+                        objRange.Value = "Account Name"
+                        objRange.HorizontalAlignment = xlHAlignLeft
+                    Case 2
+                        objRange.Value = "Currency"
+                        objRange.HorizontalAlignment = xlHAlignLeft
+                    Case 3
+                        objRange.Value = "Flagged"
+                        objRange.HorizontalAlignment = xlHAlignRight
+                    Case 4
+                        objRange.Value = "Unflagged"
+                        objRange.HorizontalAlignment = xlHAlignRight
+                    Case 5
+                        objRange.Value = "Total"
+                        objRange.HorizontalAlignment = xlHAlignRight
+                End Select
             Next
+
             intRow += 1
-        Next
 
-        objRange = ws.Columns("A:C")
-        objRange.NumberFormat = "@"
-        objRange = ws.Columns("D:F")
-        ' Builds the separators from the culture saved on entry, not from the en-US culture now
-        ' set. With "." grouping and "," decimals this gives "_(#.##0,00_);(#.##0,00)". Negatives
-        ' are shown in parentheses.
-        objRange.NumberFormat = "_(#" & cultureOnEntry.NumberFormat.CurrencyGroupSeparator & "##0" & cultureOnEntry.NumberFormat.CurrencyDecimalSeparator & "00_);(#" & cultureOnEntry.NumberFormat.CurrencyGroupSeparator & "##0" & cultureOnEntry.NumberFormat.CurrencyDecimalSeparator & "00)"
+            For Each rsRow As DataRowView In rsExcel
+                For intCol As Integer = 0 To 5
+                    objRange = ws.Range(Chr(intCol + 1 + 64) & intRow & ":" & Chr(intCol + 1 + 64) & intRow)
+                    If intCol = 0 Then
+                        ' The leading apostrophe makes Excel keep the cell as text. A dot is placed
+                        ' after the first digit, so "1234567" becomes "1.234567".
+                        objRange.Value = "'" & rsRow(0).ToString.Substring(0, 1) & "." & rsRow(0).ToString.Substring(1)
+                        objRange.HorizontalAlignment = xlHAlignLeft
+                    Else
+                        ' Relies on the SELECT column order matching the headers: name, currency,
+                        ' flagged, unflagged, total.
+                        objRange.Value = rsRow(intCol)
+                    End If
+                Next
+                intRow += 1
+            Next
 
-        objRange = ws.Columns("A:F")
-        objRange.Columns.AutoFit()
+            objRange = ws.Columns("A:C")
+            objRange.NumberFormat = "@"
+            objRange = ws.Columns("D:F")
+            ' NumberFormat always takes en-US separators; Excel shows them in the user's own.
+            ' Negatives are shown in parentheses.
+            objRange.NumberFormat = "_(#,##0.00_);(#,##0.00)"
 
-        ws = Nothing
+            objRange = ws.Columns("A:F")
+            objRange.Columns.AutoFit()
 
-        objApp.Visible = True
-        objApp.UserControl = True
+            ws = Nothing
 
-        'Restore the Culture setting
-        Threading.Thread.CurrentThread.CurrentCulture = cultureOnEntry
+            objApp.Visible = True
+            objApp.UserControl = True
+        Finally
+            'Restore the Culture setting
+            Threading.Thread.CurrentThread.CurrentCulture = cultureOnEntry
 
-        objExcel.releaseObject(objSheet)
-        objExcel.releaseObject(objBook)
-        objExcel.releaseObject(objApp)
+            objExcel.releaseObject(objSheet)
+            objExcel.releaseObject(objBook)
+            objExcel.releaseObject(objApp)
+        End Try
 
     End Sub
 

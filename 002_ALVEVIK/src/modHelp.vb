@@ -35,7 +35,7 @@ Public Module modHelp
             Else
                 Dim cntrlChild As Control
                 cntrlChild = Sender.ActiveControl
-                Do Until cntrlChild.Parent Is Nothing
+                Do Until cntrlChild Is Nothing OrElse cntrlChild.Parent Is Nothing
                     If TypeOf (cntrlChild.Parent.Tag) Is String Then
                         strHelpArguments = TJHelpArguments(CType(cntrlChild.Parent.Tag, String))
                         DisplayHelp(strHelpArguments)

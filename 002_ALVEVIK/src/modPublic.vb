@@ -121,6 +121,11 @@ Module modPublic
         hDC.DrawLine(Pen_DarkGray, ptTopRight_2, ptBottomRight_2)
         hDC.DrawLine(Pen_Black, ptBottomLeft_1, ptBottomRight_1)
         hDC.DrawLine(Pen_DarkGray, ptBottomLeft_2, ptBottomRight_2)
+        Pen_LightGray.Dispose()
+        Pen_DarkGray.Dispose()
+        Pen_White.Dispose()
+        Pen_Black.Dispose()
+        hDC.Dispose()
     End Sub
     Public Sub SaveFormSize(frmAny As Form)
         With My.Computer.Registry
@@ -140,13 +145,14 @@ Module modPublic
     Public Sub ApplyFormSize(frmAny As Form)
         With My.Computer.Registry
             ' A missing value defaults to 0, which is Normal. State is applied first so saved
-            ' bounds are used only when the form opens Normal.
+            ' bounds are used only when the form opens Normal. A key never written gives Nothing,
+            ' so each bound falls back to the form's own.
             frmAny.WindowState = .GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_WindowState", 0)
             If frmAny.WindowState = FormWindowState.Normal Then
-                frmAny.Top = .GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_Top", frmAny.Top)
-                frmAny.Left = .GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_Left", frmAny.Left)
-                frmAny.Height = .GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_Height", frmAny.Height)
-                frmAny.Width = .GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_Width", frmAny.Width)
+                frmAny.Top = If(.GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_Top", frmAny.Top), frmAny.Top)
+                frmAny.Left = If(.GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_Left", frmAny.Left), frmAny.Left)
+                frmAny.Height = If(.GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_Height", frmAny.Height), frmAny.Height)
+                frmAny.Width = If(.GetValue("HKEY_CURRENT_USER\SOFTWARE\Example Soft\Example Statements", frmAny.Name & "_Width", frmAny.Width), frmAny.Width)
             End If
         End With
     End Sub

@@ -806,7 +806,7 @@ ErrHandler:
 		End If
 
 		For lngCharCount = 1 To Len(UserString)
-			strChar = Mid(Asc(UserString), lngCharCount, 1)
+			strChar = Mid(UserString, lngCharCount, 1)
 			If strChar <> "%" And strChar <> "_" Then
 				blnWildCards = True
 				Exit For

@@ -76,8 +76,9 @@ Public Class ucTJContlsFormHeader
 
         'UserControl Layout
         Me.Dock = System.Windows.Forms.DockStyle.Top
-        ' Height is fixed at 57 on load, and docking to the top sets the width.
-        Me.SetClientSizeCore(Me.ClientRectangle.Width, 57)
+        ' Height is fixed at 57 on load, less the spacer when it is off, and docking to the top
+        ' sets the width.
+        Me.SetClientSizeCore(Me.ClientRectangle.Width, 57 - If(Me.mblnIncludesSpacer, 0, Me.tjlnSep_00.Height + Me.tjlnSpacer.Height))
 
     End Sub
     Private Sub ucTJContlsFormHeader_Resize(sender As System.Object, e As System.EventArgs) Handles MyBase.Resize
