@@ -12,12 +12,12 @@ Public Class TJHelpTests
     ''' </summary>
     Private Shared Function SampleZip() As String
         Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until Directory.Exists(Path.Combine(dir.FullName, "002_ALVEVIK"))
+        Do Until Directory.Exists(Path.Combine(dir.FullName, "ALVEVIK"))
             dir = dir.Parent
         Loop
         Dim strZip As String = Path.Combine(Path.GetTempPath, "TJHelpTests.zip")
         File.Delete(strZip)
-        ZipFile.CreateFromDirectory(Path.Combine(dir.FullName, "002_ALVEVIK", "src", "Resources", "Help Files"), strZip)
+        ZipFile.CreateFromDirectory(Path.Combine(dir.FullName, "ALVEVIK", "src", "Resources", "Help Files"), strZip)
         Return strZip
     End Function
 
