@@ -30,14 +30,14 @@ Friend Class clsHelpFile
             MtchOrderId = Regex.Match(MatchRegex.Value, "Order--?[0-9]+;")
 
             If MtchOrderId.Success Then
-                Me.OrderId = CInt(MtchOrderId.Value.ToString.Replace(";", String.Empty).Replace("Order-", String.Empty))
+                Me.OrderId = CInt(MtchOrderId.Value.Replace(";", String.Empty).Replace("Order-", String.Empty))
             End If
 
             ' Keys hold letters only; a key with digits or other characters leaves Key as Nothing.
             MtchKey = Regex.Match(MatchRegex.Value, "Key-[a-zA-Z]+;")
 
             If MtchKey.Success Then
-                Me.Key = MtchKey.Value.ToString.Replace(";", String.Empty).Replace("Key-", String.Empty)
+                Me.Key = MtchKey.Value.Replace(";", String.Empty).Replace("Key-", String.Empty)
             End If
 
             Me.Name = Me.Name.Replace(MatchRegex.Value, String.Empty)
@@ -62,14 +62,14 @@ Friend Class clsHelpFile
         Next
     End Sub
 
-    Sub ReadChildHelpFilesRecursive(ByRef Parentdirr As DirectoryInfo)
+    Sub ReadChildHelpFilesRecursive(ByRef ParentDir As DirectoryInfo)
 
         ' Files are added before subfolders; sorting reorders both together.
-        For Each ArchivoActual As System.IO.FileInfo In Parentdirr.GetFiles()
+        For Each ArchivoActual As System.IO.FileInfo In ParentDir.GetFiles()
             Me.ChildHelpFiles.Add(New clsHelpFile(ArchivoActual.FullName, HlpViewer))
         Next
 
-        For Each CarpetaActual As System.IO.DirectoryInfo In Parentdirr.GetDirectories()
+        For Each CarpetaActual As System.IO.DirectoryInfo In ParentDir.GetDirectories()
             Dim tmpHlpFile As New clsHelpFile(CarpetaActual.FullName, HlpViewer)
             Me.ChildHelpFiles.Add(tmpHlpFile)
             tmpHlpFile.ReadChildHelpFilesRecursive(CarpetaActual)

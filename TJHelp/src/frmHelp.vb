@@ -9,7 +9,7 @@ Friend Class frmHelp
     Private HelpHandler As clsHelpViewerHandler
     Private TempPathRoot As String
     Private TempPathDocuments As String
-    Private PreviousSelelectedNode As TreeNode
+    Private PreviousSelectedNode As TreeNode
     Private DefaultFilterText As Boolean = True
     Private MouseDownOnTreeViewPlusMinus As Boolean
     Private _Initialised As Boolean
@@ -86,7 +86,7 @@ Friend Class frmHelp
     ''' <remarks></remarks>
     Private Sub frmHelp_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
         If Directory.Exists(TempPathRoot) Then Directory.Delete(TempPathRoot, True)
-        PreviousSelelectedNode = Nothing
+        PreviousSelectedNode = Nothing
     End Sub
 
     ''' <summary>
@@ -106,13 +106,13 @@ Friend Class frmHelp
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub TreeView_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TreeView.AfterSelect
-        If PreviousSelelectedNode IsNot Nothing Then
-            PreviousSelelectedNode.BackColor = TreeView.BackColor
+        If PreviousSelectedNode IsNot Nothing Then
+            PreviousSelectedNode.BackColor = TreeView.BackColor
         End If
 
         TreeView.SelectedNode.BackColor = Color.White
 
-        PreviousSelelectedNode = e.Node
+        PreviousSelectedNode = e.Node
 
         If GetWebBrowserURL.Equals(e.Node.Tag.ToString, StringComparison.CurrentCultureIgnoreCase) Then
             Exit Sub
@@ -240,25 +240,25 @@ Friend Class frmHelp
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub txtSearch_KeyPress(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtSearch.KeyUp
+    Private Sub txtSearch_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtSearch.KeyUp
         DefaultFilterText = txtSearch.Text.Trim.Length = 0
         Cursor.Current = Cursors.WaitCursor
 
         Try
-            Dim ThreadResults As ReadOnlyCollection(Of String)
+            Dim SearchResults As ReadOnlyCollection(Of String)
 
             TreeView.BeginUpdate()
 
             TreeView.Nodes.Clear()
             If txtSearch.TextLength > 0 Then
-                ThreadResults = FileIO.FileSystem.FindInFiles(TempPathDocuments, txtSearch.Text, True, FileIO.SearchOption.SearchAllSubDirectories)
+                SearchResults = FileIO.FileSystem.FindInFiles(TempPathDocuments, txtSearch.Text, True, FileIO.SearchOption.SearchAllSubDirectories)
 
-                For Each ThreadResult As String In ThreadResults
-                    TreeView.Nodes.Add(HelpHandler.DicPathToNodes(ThreadResult).Clone)
+                For Each SearchResult As String In SearchResults
+                    TreeView.Nodes.Add(HelpHandler.DicPathToNodes(SearchResult).Clone)
                 Next
 
-                For Each ThreadResult As String In HelpHandler.SearchFileNameRecursive(txtSearch.Text, ThreadResults)
-                    TreeView.Nodes.Add(HelpHandler.DicPathToNodes(ThreadResult).Clone)
+                For Each SearchResult As String In HelpHandler.SearchFileNameRecursive(txtSearch.Text, SearchResults)
+                    TreeView.Nodes.Add(HelpHandler.DicPathToNodes(SearchResult).Clone)
                 Next
 
                 If TreeView.Nodes.Count = 1 AndAlso Path.HasExtension(CType(TreeView.Nodes(0).Tag, String)) Then
@@ -289,21 +289,21 @@ Friend Class frmHelp
         Dim currentNode As TreeNode
 
         If parentNode.Tag = GetWebBrowserURL Then
-            If PreviousSelelectedNode IsNot Nothing Then
-                PreviousSelelectedNode.BackColor = TreeView.BackColor
+            If PreviousSelectedNode IsNot Nothing Then
+                PreviousSelectedNode.BackColor = TreeView.BackColor
             End If
             parentNode.BackColor = Color.White
-            PreviousSelelectedNode = parentNode
+            PreviousSelectedNode = parentNode
             Exit Sub
         End If
 
         For Each currentNode In parentNode.Nodes
             If currentNode.Tag = GetWebBrowserURL Then
-                If PreviousSelelectedNode IsNot Nothing Then
-                    PreviousSelelectedNode.BackColor = TreeView.BackColor
+                If PreviousSelectedNode IsNot Nothing Then
+                    PreviousSelectedNode.BackColor = TreeView.BackColor
                 End If
                 currentNode.BackColor = Color.White
-                PreviousSelelectedNode = currentNode
+                PreviousSelectedNode = currentNode
                 parentNode.Expand()
                 Exit Sub
             End If
@@ -349,7 +349,7 @@ Friend Class frmHelp
             TreeView.EndUpdate()
         End If
 
-        If key Is Nothing OrElse key.ToString.Trim.Length = 0 Then
+        If key Is Nothing OrElse key.Trim.Length = 0 Then
             If TreeView.Nodes.Count > 0 Then TreeView.SelectedNode = TreeView.Nodes(0)
         Else
             helpFileNode = Nothing

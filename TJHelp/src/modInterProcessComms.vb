@@ -12,7 +12,7 @@ Friend Module modInterProcessComms
     ''' <remarks></remarks>
     <StructLayout(LayoutKind.Sequential)> _
     Private Structure CopyData
-        Public KeyLength As IntPtr
+        Public Data As IntPtr                   ' Not used: the key travels in KeyPointer
         Public KeyBytesLength As Integer        ' Length of the data pointed to by KeyPointer, in bytes
         Public KeyPointer As IntPtr             ' Pointer value (key) being transfered
     End Structure
