@@ -238,9 +238,9 @@ ErrLabel:
     ''' Start is logged only when a hidden form is shown. A visible form only gets focus, so each
     ''' showing logs one start.
     ''' </summary>
-    Private Sub ShowForm(ByRef fAcutal As Form, ByRef ProgramName As String)
+    Private Sub ShowForm(ByRef fActual As Form, ByRef ProgramName As String)
 
-        With fAcutal
+        With fActual
             If .Visible = False Then
                 .Show()
                 AddToEventsLog(gApp.SessionNumber, mstrFMAUserID, "NK_APPS", EventsRecType.ertLogStartEnd, ProgramName, EventsStartEnd.eseStart)
@@ -271,11 +271,9 @@ ErrLabel:
         ' gives gLedgers(0)=1, gLedgers(1)=0 and gLedgers(2)=2. A short or non-digit string raises
         ' an error.
         If Len(Parameters) > 0 Then
-            With Parameters
-                For intLedger = 0 To UBound(gLedgers)
-                    gLedgers(intLedger) = CInt(Mid(Parameters, intLedger + 1, 1))
-                Next
-            End With
+            For intLedger = 0 To UBound(gLedgers)
+                gLedgers(intLedger) = CInt(Mid(Parameters, intLedger + 1, 1))
+            Next
         Else
 
             ' Set-up arrays with Ledger Info

@@ -21,7 +21,7 @@ Public Class frmExtraVouchers
     End Sub
 
     Private Sub frmExtraVouchers_Load(sender As Object, e As EventArgs) Handles Me.Load
-        LoadExraVouchers()
+        LoadExtraVouchers()
         LoadVoucherGroups()
     End Sub
 
@@ -74,7 +74,7 @@ Public Class frmExtraVouchers
         Cursor = Cursors.Default
     End Sub
 
-    Private Sub LoadExraVouchers()
+    Private Sub LoadExtraVouchers()
         Dim iRow As Integer
         Dim dtTemp As DataTable
 
@@ -136,7 +136,7 @@ Public Class frmExtraVouchers
                         Exit Function
                     End If
                     ' The dot is stripped so the table gets the 8-character form that
-                    ' LoadExraVouchers splits again, e.g. "AB.123456" becomes "AB123456".
+                    ' LoadExtraVouchers splits again, e.g. "AB.123456" becomes "AB123456".
                     gdsFilter.Tables("ExtraVouchers").Rows.Add(Replace(Voucher(0), ".", ""))
                 End If
             Next iRow
@@ -234,11 +234,11 @@ Public Class frmExtraVouchers
                     ' With From "A1" and To "B3" over groups A0, A2, B1 and B4, rows A2 to B1 are
                     ' ticked. From is replaced with the first matching code so the grid can scroll
                     ' to it after re-sorting.
-                    If fgVoucherGroups.Rows(iRow)(1).ToString >= StartVoucherGroup.ToString AndAlso startRow = -1 Then
+                    If fgVoucherGroups.Rows(iRow)(1).ToString >= StartVoucherGroup AndAlso startRow = -1 Then
                         startRow = iRow
                         StartVoucherGroup = fgVoucherGroups.Rows(iRow)(1).ToString
                     End If
-                    If fgVoucherGroups.Rows(iRow)(1).ToString <= EndVoucherGroup.ToString Then
+                    If fgVoucherGroups.Rows(iRow)(1).ToString <= EndVoucherGroup Then
                         endRow = iRow
                     End If
                 Next iRow

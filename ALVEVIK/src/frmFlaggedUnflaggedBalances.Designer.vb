@@ -29,7 +29,7 @@ Partial Class frmFlaggedUnflaggedBalances
         Me.btnSearchAccountFrom = New System.Windows.Forms.Button()
         Me.lblAccount = New System.Windows.Forms.Label()
         Me.lblTo = New System.Windows.Forms.Label()
-        Me.Label1 = New System.Windows.Forms.Label()
+        Me.lblBookDate = New System.Windows.Forms.Label()
         Me.c1deBookDateTo = New C1.Win.C1Input.C1DateEdit()
         Me.c1deBookDateFrom = New C1.Win.C1Input.C1DateEdit()
         Me.lblTo2 = New System.Windows.Forms.Label()
@@ -103,14 +103,14 @@ Partial Class frmFlaggedUnflaggedBalances
         Me.lblTo.TabIndex = 42
         Me.lblTo.Text = "to"
         '
-        'Label1
+        'lblBookDate
         '
-        Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(12, 54)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(61, 13)
-        Me.Label1.TabIndex = 48
-        Me.Label1.Text = "Book Date:"
+        Me.lblBookDate.AutoSize = True
+        Me.lblBookDate.Location = New System.Drawing.Point(12, 54)
+        Me.lblBookDate.Name = "lblBookDate"
+        Me.lblBookDate.Size = New System.Drawing.Size(61, 13)
+        Me.lblBookDate.TabIndex = 48
+        Me.lblBookDate.Text = "Book Date:"
         '
         'c1deBookDateTo
         '
@@ -214,7 +214,7 @@ Partial Class frmFlaggedUnflaggedBalances
         Me.Controls.Add(Me.lblToVG)
         Me.Controls.Add(Me.txtFromVG)
         Me.Controls.Add(Me.lblVoucherGroups)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lblBookDate)
         Me.Controls.Add(Me.c1deBookDateTo)
         Me.Controls.Add(Me.c1deBookDateFrom)
         Me.Controls.Add(Me.lblTo2)
@@ -239,7 +239,7 @@ Partial Class frmFlaggedUnflaggedBalances
     Friend WithEvents btnSearchAccountFrom As Button
     Friend WithEvents lblAccount As Label
     Friend WithEvents lblTo As Label
-    Friend WithEvents Label1 As Label
+    Friend WithEvents lblBookDate As Label
     Friend WithEvents c1deBookDateTo As C1.Win.C1Input.C1DateEdit
     Friend WithEvents c1deBookDateFrom As C1.Win.C1Input.C1DateEdit
     Friend WithEvents lblTo2 As Label

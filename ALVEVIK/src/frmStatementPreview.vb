@@ -4,7 +4,7 @@ Public Class frmStatementPreview
     ''' frmFilter must still be open when this form closes; otherwise objForm is Nothing and the
     ''' Show call throws.
     ''' </summary>
-    Private Sub frmStatementPreview3_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmStatementPreview_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim objForm As Form
 
         ' reshow the filter form
@@ -14,8 +14,8 @@ Public Class frmStatementPreview
             objForm.WindowState = FormWindowState.Normal
         End If
         ' focus on the first textbox
-        Dim ctrl = CType(objForm.Controls.Item("pnlMain"), Control)
-        ctrl = CType(ctrl.Controls.Item("txtAccountFrom"), Control)
+        Dim ctrl = objForm.Controls.Item("pnlMain")
+        ctrl = ctrl.Controls.Item("txtAccountFrom")
         ctrl.Focus()
 
         SaveFormSize(Me)
@@ -23,7 +23,7 @@ Public Class frmStatementPreview
 
     End Sub
 
-    Private Sub frmStatementPreview3_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+    Private Sub frmStatementPreview_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         Dim objStatement As New clsStatementDocument
         Const PANE_INDEX_TEXT_SEARCH = 0
 
@@ -35,7 +35,7 @@ Public Class frmStatementPreview
         ' format; the UI culture is restored right after.
         Dim objThread As Threading.Thread = Threading.Thread.CurrentThread
         Dim objCulture As Globalization.CultureInfo = objThread.CurrentCulture
-        SetFMADocsCulureFormat(objCulture)
+        SetFMADocsCultureFormat(objCulture)
         objThread.CurrentCulture = objCulture
 
         c1ppStatement.Document = objStatement.GetReport
@@ -45,7 +45,7 @@ Public Class frmStatementPreview
         'Latest dates/times obtained. Revert to UI culture for the thread.
         objThread = Threading.Thread.CurrentThread
         objCulture = objThread.CurrentCulture
-        SetUICulureFormat(objCulture)
+        SetUICultureFormat(objCulture)
         objThread.CurrentCulture = objCulture
 
         ' Read only after GetReport has run, so the row count reflects this statement.

@@ -23,7 +23,7 @@ Partial Class frmTest
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.btnRun = New System.Windows.Forms.Button()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnBalances = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'btnRun
@@ -35,21 +35,21 @@ Partial Class frmTest
         Me.btnRun.Text = "Run Nk Statements"
         Me.btnRun.UseVisualStyleBackColor = True
         '
-        'Button1
+        'btnBalances
         '
-        Me.Button1.Location = New System.Drawing.Point(12, 41)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(158, 23)
-        Me.Button1.TabIndex = 2
-        Me.Button1.Text = "Run Flagged/Unflagged"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnBalances.Location = New System.Drawing.Point(12, 41)
+        Me.btnBalances.Name = "btnBalances"
+        Me.btnBalances.Size = New System.Drawing.Size(158, 23)
+        Me.btnBalances.TabIndex = 2
+        Me.btnBalances.Text = "Run Flagged/Unflagged"
+        Me.btnBalances.UseVisualStyleBackColor = True
         '
         'frmTest
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(182, 77)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnBalances)
         Me.Controls.Add(Me.btnRun)
         Me.Name = "frmTest"
         Me.Text = "Test NK Statements"
@@ -57,5 +57,5 @@ Partial Class frmTest
 
     End Sub
     Friend WithEvents btnRun As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnBalances As System.Windows.Forms.Button
 End Class

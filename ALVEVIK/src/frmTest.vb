@@ -19,7 +19,7 @@ Public Class frmTest
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub btnBalances_Click(sender As Object, e As EventArgs) Handles btnBalances.Click
         mFMAInterface.Communicate(False, "1")
 
     End Sub

@@ -40,11 +40,11 @@ Module modFormatting
     End Sub
 
 
-    Public Sub SetUICulureFormat(ByRef Culture As Globalization.CultureInfo)
+    Public Sub SetUICultureFormat(ByRef Culture As Globalization.CultureInfo)
         Culture.NumberFormat = GetUINumberFormat()
         Culture.DateTimeFormat = GetUIDateFormat()
     End Sub
-    Public Sub SetFMADocsCulureFormat(ByRef Culture As Globalization.CultureInfo)
+    Public Sub SetFMADocsCultureFormat(ByRef Culture As Globalization.CultureInfo)
         Culture.NumberFormat = GetFMADocsNumberFormat()
         Culture.DateTimeFormat = GetFMADocsDateFormat()
     End Sub

@@ -142,15 +142,15 @@ Module modStringManipulation
     ''' CRLF, CRLF gives "A:B".
     ''' </summary>
     Public Function EncodedNameAddress(ByVal NameAddress As String) As String
-        Dim GblnStopLoop As Long
-        GblnStopLoop = Len(NameAddress) - 1
-        While GblnStopLoop > 0
-            If Mid(NameAddress, GblnStopLoop, 2) <> vbCrLf Then
+        Dim lngEnd As Long
+        lngEnd = Len(NameAddress) - 1
+        While lngEnd > 0
+            If Mid(NameAddress, lngEnd, 2) <> vbCrLf Then
                 Exit While
             End If
-            GblnStopLoop = GblnStopLoop - 2
+            lngEnd = lngEnd - 2
         End While
-        EncodedNameAddress = Replace$(Left(NameAddress, GblnStopLoop + 1), vbCrLf, ":")
+        EncodedNameAddress = Replace$(Left(NameAddress, lngEnd + 1), vbCrLf, ":")
     End Function
 
     ''' <summary>

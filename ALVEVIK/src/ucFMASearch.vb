@@ -101,7 +101,7 @@ Partial Public Class ucFMASearch
 		End Get
 
 		Set(ByVal value As SearchTypes)
-			Dim lngWidth As Integer
+			Dim lngLedger As Integer
 			Dim sControlsPerRow As Short
 
 			If mSearchType = SearchTypes.SEARCH_TYPE_ACCOUNT Then
@@ -184,26 +184,26 @@ Partial Public Class ucFMASearch
 					Controls.Container = pnlAccountLedgers
 					Controls.Control = chkAccountLedger_1
 
-					For lngWidth = 1 To 9
-						If gLedgers(lngWidth) = LedgerTypes.LEDGER_TYPE_UNUSED Or (value = SearchTypes.SEARCH_TYPE_SUBLEDGER_CREDITORS And gLedgers(lngWidth) <> LedgerTypes.LEDGER_TYPE_CREDITORS) Or (value = SearchTypes.SEARCH_TYPE_SUBLEDGER_DEBTORS And gLedgers(lngWidth) <> LedgerTypes.LEDGER_TYPE_DEBTORS) Then
-							Controls.Enabled(lngWidth, False)
-							Controls.Checked(lngWidth, False)
+					For lngLedger = 1 To 9
+						If gLedgers(lngLedger) = LedgerTypes.LEDGER_TYPE_UNUSED Or (value = SearchTypes.SEARCH_TYPE_SUBLEDGER_CREDITORS And gLedgers(lngLedger) <> LedgerTypes.LEDGER_TYPE_CREDITORS) Or (value = SearchTypes.SEARCH_TYPE_SUBLEDGER_DEBTORS And gLedgers(lngLedger) <> LedgerTypes.LEDGER_TYPE_DEBTORS) Then
+							Controls.Enabled(lngLedger, False)
+							Controls.Checked(lngLedger, False)
 						ElseIf Len(mstrSubLedgersAllowed) Then
-							If InStr(mstrSubLedgersAllowed, lngWidth) = 0 Then
-								Controls.Enabled(lngWidth, False)
-								Controls.Checked(lngWidth, False)
+							If InStr(mstrSubLedgersAllowed, lngLedger) = 0 Then
+								Controls.Enabled(lngLedger, False)
+								Controls.Checked(lngLedger, False)
 							Else
-								Controls.Checked(lngWidth, True)
-								If Len(mstrSubLedgersAllowed) = 1 Then Controls.Enabled(lngWidth, False)
+								Controls.Checked(lngLedger, True)
+								If Len(mstrSubLedgersAllowed) = 1 Then Controls.Enabled(lngLedger, False)
 							End If
 						Else
 							If value <> SearchTypes.SEARCH_TYPE_SUBLEDGERACCOUNT Then
-								Controls.Checked(lngWidth, True)
+								Controls.Checked(lngLedger, True)
 							Else
 								'Do NOT check any boxes.
 							End If
 						End If
-					Next lngWidth
+					Next lngLedger
 
 				Case SearchTypes.SEARCH_TYPE_NOMINALACCOUNT
 					If mSearchType = SearchTypes.SEARCH_TYPE_NONE Then
@@ -340,21 +340,21 @@ Partial Public Class ucFMASearch
 
 	Friend Sub Activated()
 
-		Dim ctlPhone As TextBox
+		Dim ctlFocus As TextBox
 
 		If txtSearchString.Visible = True Then
-			ctlPhone = txtSearchString
+			ctlFocus = txtSearchString
 			If Len(txtSearchString.Text) = 0 Then
 				If Len(txtAccountPostcode.Text) > 0 Then
-					ctlPhone = txtAccountPostcode
+					ctlFocus = txtAccountPostcode
 				ElseIf Len(txtVATReg.Text) > 0 Then
-					ctlPhone = txtVATReg
+					ctlFocus = txtVATReg
 				ElseIf Len(txtAccountPhone.Text) > 0 Then
-					ctlPhone = txtAccountPhone
+					ctlFocus = txtAccountPhone
 				End If
 			End If
 			'Select all of the text:
-			With ctlPhone
+			With ctlFocus
 				.Focus()
 				.SelectionStart = 0
 				.SelectionLength = Len(.Text)
@@ -399,25 +399,25 @@ Partial Public Class ucFMASearch
 		Dim lngLedger As Integer
 		Dim clsControls As New clsControls
 		Dim strAllLedgers As String
-		Dim blnDateSelectionError As Boolean
-		Dim dwOrigSearchType_Renamed As SearchTypes
+		Dim blnAssLedgerError As Boolean
+		Dim dwOrigSearchType As SearchTypes
 
 		On Error GoTo ErrHandler
 
 
 		' Save vars.
 		' ~~~~~~~~~~
-		dwOrigSearchType_Renamed = IIf(mSearchType = SearchTypes.SEARCH_TYPE_NONE, mSubSearchType, mSearchType)
+		dwOrigSearchType = IIf(mSearchType = SearchTypes.SEARCH_TYPE_NONE, mSubSearchType, mSearchType)
 		RegSaveOptions()
 
 
 		' Prepare statements.
 		' ~~~~~~~~~~~~~~~~~~~
-		If dwOrigSearchType_Renamed = SearchTypes.SEARCH_TYPE_FIXEDASSETCODE12 Then
-			Dim ValidateArgs As New CancelEventArgs(blnDateSelectionError)
+		If dwOrigSearchType = SearchTypes.SEARCH_TYPE_FIXEDASSETCODE12 Then
+			Dim ValidateArgs As New CancelEventArgs(blnAssLedgerError)
 			txtAssLedger_Validating(txtAssLedger, ValidateArgs)
-			blnDateSelectionError = ValidateArgs.Cancel
-			If blnDateSelectionError Then
+			blnAssLedgerError = ValidateArgs.Cancel
+			If blnAssLedgerError Then
 				txtAssLedger.Focus()
 				Exit Sub
 			End If
@@ -428,7 +428,7 @@ Partial Public Class ucFMASearch
 			MSQL = UserStringToSQL(txtSearchString.Text, False)
 		End If
 
-		Select Case dwOrigSearchType_Renamed
+		Select Case dwOrigSearchType
 			Case SearchTypes.SEARCH_TYPE_COSTCENTRE
 				CreateStatusSQL(iStatus, SSQL, "C")
 			Case SearchTypes.SEARCH_TYPE_PROJECT
@@ -439,7 +439,7 @@ Partial Public Class ucFMASearch
 				CreateStatusSQL(iStatus, SSQL)
 		End Select
 
-		Select Case dwOrigSearchType_Renamed
+		Select Case dwOrigSearchType
 			Case SearchTypes.SEARCH_TYPE_NOMINALACCOUNT
 
 
@@ -599,7 +599,7 @@ Partial Public Class ucFMASearch
 				CSQL = CSQL & " FROM EUROBS.ESPANS WHERE "
 				If Len(txtAssLedger.Text) Then
 					CSQL = CSQL & "Upper(Substring(ASS_KEY,1,6)) = '" & mstrCompany & UCase(txtAssLedger.Text) & "' "
-					If dwOrigSearchType_Renamed = SearchTypes.SEARCH_TYPE_FIXEDASSETCODE12 Then
+					If dwOrigSearchType = SearchTypes.SEARCH_TYPE_FIXEDASSETCODE12 Then
 						mstrAssetLedger = txtAssLedger.Text
 					End If
 				Else
@@ -661,7 +661,7 @@ Partial Public Class ucFMASearch
 				btnStop.Enabled = False
 			Else
 
-				If gApp.HostType = HostTypes.HOST_HPUX Or dwOrigSearchType_Renamed = SearchTypes.SEARCH_TYPE_SUBLEDGERACCOUNT Or dwOrigSearchType_Renamed = SearchTypes.SEARCH_TYPE_SUBLEDGER_CREDITORS Or dwOrigSearchType_Renamed = SearchTypes.SEARCH_TYPE_SUBLEDGER_DEBTORS Then
+				If gApp.HostType = HostTypes.HOST_HPUX Or dwOrigSearchType = SearchTypes.SEARCH_TYPE_SUBLEDGERACCOUNT Or dwOrigSearchType = SearchTypes.SEARCH_TYPE_SUBLEDGER_CREDITORS Or dwOrigSearchType = SearchTypes.SEARCH_TYPE_SUBLEDGER_DEBTORS Then
 
 					Dim I As Integer
 					Dim J As Integer
@@ -708,7 +708,7 @@ Partial Public Class ucFMASearch
 						System.Windows.Forms.Application.DoEvents()
 
 						If Not mblnSearchCancelled Then
-							AfterDataRefresh(dwOrigSearchType_Renamed)
+							AfterDataRefresh(dwOrigSearchType)
 
 							If RunningUnderIDE() Then DebugPrint(4)
 
