@@ -181,8 +181,6 @@ Public Class clsExcel
                     ExcelRC.Value = tbl.Columns(ColIdx).ColumnName
                 Next
                 RowIdx += 1
-                Dim sw As New Stopwatch
-                sw.Start()
                 ' Rows come from the view, so its sort and filter apply. MaxProgress counted every
                 ' row, so a filter raises fewer increments than announced.
                 For Each Rw As DataRowView In tbl.DefaultView

@@ -47,9 +47,6 @@ Public Class frmFlaggedUnflaggedBalances
 
     Private Sub btnExport_Click(sender As Object, e As EventArgs) Handles btnExport.Click
 
-        Dim dlg = New SaveFileDialog()
-        Dim headerFont As New Font("Arial", 10, FontStyle.Regular)
-        Dim titleFont As New Font("Arial", 10, FontStyle.Bold)
         ' The button is disabled and the wait cursor shown while exporting. Both are restored on
         ' each return path.
         btnExport.Enabled = False
@@ -68,7 +65,6 @@ Public Class frmFlaggedUnflaggedBalances
             Me.Cursor = Cursors.Default
             btnExport.Enabled = True
         End Try
-        Return
     End Sub
 
     Private Sub GenerateExportNew()

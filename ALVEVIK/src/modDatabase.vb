@@ -20,13 +20,12 @@ Module modDatabase
     ''' variable. Fill opens and closes the connection itself.
     ''' </summary>
     Function GetDS(ByVal SQL As String, Optional ByRef ds As DataSet = Nothing, Optional ByRef TableName As String = "") As DataSet
-        Dim cnConn As OleDbConnection = New OleDbConnection
+        Dim cnConn As OleDbConnection
         Dim oclDataAdapter As OleDbDataAdapter = New OleDbDataAdapter
         If ds Is Nothing Then
             ds = New DataSet
         End If
 
-        Dim nowVindicate As DateTime = Now()
         cnConn = New OleDbConnection(ConnectionString)
         Dim oclCommand As OleDbCommand = New OleDbCommand(SQLSpecificDB(SQL), cnConn)
         oclDataAdapter.SelectCommand = oclCommand
@@ -41,12 +40,11 @@ Module modDatabase
         GetDS = ds
     End Function
     Function GetView(ByVal SQL As String) As DataView
-        Dim cnConn As OleDbConnection = New OleDbConnection
+        Dim cnConn As OleDbConnection
         Dim oclDataAdapter As OleDbDataAdapter = New OleDbDataAdapter
         Dim oclCommand As OleDbCommand
         Dim ds As DataSet = New DataSet
 
-        Dim nowVindicate As DateTime = Now()
         GetView = New DataView
         cnConn = New OleDbConnection(ConnectionString)
         oclCommand = New OleDbCommand(SQLSpecificDB(SQL), cnConn)
@@ -83,9 +81,8 @@ Module modDatabase
     ''' errors are caught; a failing Open throws to the caller.
     ''' </summary>
     Function ExecuteSQL(ByVal SQL As String, Optional ByRef ErrorMessage As String = "") As Long
-        Dim cnConn As OleDbConnection = New OleDbConnection
+        Dim cnConn As OleDbConnection
 
-        Dim nowVindicate As DateTime = Now()
         cnConn = New OleDbConnection(ConnectionString)
         cnConn.Open()
         Dim oclCommand As OleDbCommand = New OleDbCommand(SQLSpecificDB(SQL), cnConn)

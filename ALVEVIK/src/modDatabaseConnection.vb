@@ -121,11 +121,9 @@ ErrHandler:
 
     Public Function DateToOra(ByVal DateIn As String, Optional ByVal Format As String = "") As String
         If Len(Format) = 0 Then Format = "yyyyMMdd"
-        Dim soOraDate As String
         ' Quotes are doubled so both values stay inside Oracle string literals. The format
         ' defaults to yyyyMMdd.
-        soOraDate = "TO_DATE('" & Replace(DateIn, "'", "''") & "','" & Replace(Format, "'", "''") & "')"
-        DateToOra = soOraDate
+        DateToOra = "TO_DATE('" & Replace(DateIn, "'", "''") & "','" & Replace(Format, "'", "''") & "')"
     End Function
 
     ''' <summary>
