@@ -35,8 +35,8 @@ Public Class frmFMASearch
 
         ' The control reports its content size, so the frame and the areas above and below the
         ' control are added. Content 640 wide with a 16 pixel frame gives a minimum width of 656.
-        width += BoardersWidth
-        height += ucFMASearch.Top + stsInfo.Height + BoardersHeight
+        width += BordersWidth
+        height += ucFMASearch.Top + stsInfo.Height + BordersHeight
         Me.MinimumSize = New Size(width, height)
         If ucFMASearch.pnlGridContain.Visible = False Then
             Me.MaximumSize = New Size(Me.MaximumWidth, height)
@@ -136,14 +136,14 @@ Public Class frmFMASearch
         End Get
     End Property
 
-    Private ReadOnly Property BoardersWidth() As Integer
+    Private ReadOnly Property BordersWidth() As Integer
         Get
             ' The status strip spans the client width, so the difference is the frame width.
             Return Me.Width - Me.stsInfo.Width
         End Get
     End Property
 
-    Private ReadOnly Property BoardersHeight() As Integer
+    Private ReadOnly Property BordersHeight() As Integer
         Get
             ' The strip sits at the bottom of the client area, so this is the height of the
             ' caption and frame.

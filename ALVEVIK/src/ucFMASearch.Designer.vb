@@ -70,7 +70,7 @@ Partial Class ucFMASearch
         Me.chkAccountLedger_3 = New System.Windows.Forms.CheckBox()
         Me.chkAccountLedger_2 = New System.Windows.Forms.CheckBox()
         Me.chkAccountLedger_1 = New System.Windows.Forms.CheckBox()
-        Me.lblSublegders = New System.Windows.Forms.Label()
+        Me.lblSubledgers = New System.Windows.Forms.Label()
         Me.tjclStatus = New ucTJContlsLine()
         Me.tjclAccountLedgers2 = New ucTJContlsLine()
         Me.tjclAccountLedgers1 = New ucTJContlsLine()
@@ -598,7 +598,7 @@ Partial Class ucFMASearch
         Me.pnlAccountLedgers.Controls.Add(Me.chkAccountLedger_3)
         Me.pnlAccountLedgers.Controls.Add(Me.chkAccountLedger_2)
         Me.pnlAccountLedgers.Controls.Add(Me.chkAccountLedger_1)
-        Me.pnlAccountLedgers.Controls.Add(Me.lblSublegders)
+        Me.pnlAccountLedgers.Controls.Add(Me.lblSubledgers)
         Me.pnlAccountLedgers.Controls.Add(Me.tjclAccountLedgers1)
         Me.pnlAccountLedgers.Controls.Add(Me.chkAccountDebtors)
         Me.pnlAccountLedgers.Location = New System.Drawing.Point(10, 15)
@@ -750,14 +750,14 @@ Partial Class ucFMASearch
         Me.chkAccountLedger_1.Text = "&1"
         Me.chkAccountLedger_1.UseVisualStyleBackColor = False
         '
-        'lblSublegders
+        'lblSubledgers
         '
-        Me.lblSublegders.AutoSize = True
-        Me.lblSublegders.Location = New System.Drawing.Point(0, 0)
-        Me.lblSublegders.Name = "lblSublegders"
-        Me.lblSublegders.Size = New System.Drawing.Size(45, 13)
-        Me.lblSublegders.TabIndex = 82
-        Me.lblSublegders.Text = "Legders"
+        Me.lblSubledgers.AutoSize = True
+        Me.lblSubledgers.Location = New System.Drawing.Point(0, 0)
+        Me.lblSubledgers.Name = "lblSubledgers"
+        Me.lblSubledgers.Size = New System.Drawing.Size(45, 13)
+        Me.lblSubledgers.TabIndex = 82
+        Me.lblSubledgers.Text = "Legders"
         '
         'tjclStatus
         '
@@ -835,7 +835,7 @@ Partial Class ucFMASearch
     Public WithEvents btnNewSearch As System.Windows.Forms.Button
     Friend WithEvents grpSearch As System.Windows.Forms.GroupBox
     Friend WithEvents pnlAccountLedgers As System.Windows.Forms.Panel
-    Friend WithEvents lblSublegders As System.Windows.Forms.Label
+    Friend WithEvents lblSubledgers As System.Windows.Forms.Label
     Friend WithEvents tjclAccountLedgers1 As ucTJContlsLine
     Public WithEvents chkAccountCreditors As System.Windows.Forms.CheckBox
     Public WithEvents chkAccountDebtors As System.Windows.Forms.CheckBox

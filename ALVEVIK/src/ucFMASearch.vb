@@ -1050,7 +1050,7 @@ ErrHandler:
 		' Set captions.
 		btnFindNow.Text = "Search Now"
 		btnNewSearch.Text = "Ne&w Search"
-		lblSublegders.Text = "Subledgers"
+		lblSubledgers.Text = "Subledgers"
 		chkAccountCreditors.Text = "&Creditors"
 		chkAccountDebtors.Text = "&Debtors"
 		lblAssLedger.Text = "Asset &Ledger:"
